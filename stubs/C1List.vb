@@ -122,9 +122,9 @@ Namespace Global.C1.Win.C1List
         ' to its text, the completion selected; text that begins no item stays as typed.
         Protected Overrides Sub OnTextChanged(e As EventArgs)
             MyBase.OnTextChanged(e)
-            Dim typed = Text
-            Dim index = FindString(typed)
-            If Not AutoCompletion OrElse Completing OrElse Erasing OrElse typed = "" OrElse index < 0 Then Return
+            If Not AutoCompletion OrElse Completing OrElse Erasing OrElse Text = "" Then Return
+            Dim typed = Text, index = FindString(typed)
+            If index < 0 Then Return
             Completing = True
             If AutoDropDown AndAlso Focused Then DroppedDown = True
             Text = GetItemText(Items(index))
