@@ -31,7 +31,7 @@ Public Class Form1
             .Cols("DrAmt").Caption = "Amount"
             .Cols("DrAmt").Width = 100
             .Cols("DrAmt").Format = "###,##0.00"
-            .Cols("DrAmt").TextAlignFixed = 1 + 6
+            .Cols("DrAmt").TextAlignFixed = C1.Win.C1FlexGrid.TextAlignEnum.RightCenter
 
             .Styles("Normal").Font = New Font("Arial", 9)
             .Styles("Focus").BackColor = Color.Honeydew

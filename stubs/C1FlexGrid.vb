@@ -12,6 +12,10 @@ Namespace Global.C1.Win.C1FlexGrid
         Both
     End Enum
 
+    Public Enum TextAlignEnum
+        RightCenter = 7
+    End Enum
+
     Public Class C1FlexGrid
         Inherits DataGridView
 
@@ -261,8 +265,8 @@ Namespace Global.C1.Win.C1FlexGrid
 
         ' The header's alignment: left, centre or right is the value \ 3, top, middle or bottom the
         ' value Mod 3.
-        Public WriteOnly Property TextAlignFixed As Integer
-            Set(value As Integer)
+        Public WriteOnly Property TextAlignFixed As TextAlignEnum
+            Set(value As TextAlignEnum)
                 HeaderCell.Style.Alignment = CType(1 << (4 * (value Mod 3) + value \ 3), DataGridViewContentAlignment)
             End Set
         End Property
