@@ -97,7 +97,7 @@ Public Class Form1
 
 
         ' =======================================================================
-        ' 1. Creating combobox for search by partial name
+        ' Creating combobox for search by partial name
         ' =======================================================================
 
         lstGLAcNo_filtered.SortByGLName()
